@@ -270,7 +270,6 @@ Public Class Form1
                 For sc14 = 0 To 7
                     If blaster(sc14).Visible = False Then
                         blaster(sc14).Location = zako(sc13).Location
-                        blaster(sc14).Visible = True
                         dx = fighter.Location.X
                         dy = fighter.Location.Y
 
@@ -279,13 +278,15 @@ Public Class Form1
                         ' Velocity is the direction to the fighter scaled to 14 px per tick.
                         ' Example: with the fighter 60 px right and 80 px below, the distance is
                         ' 100 and the velocity (8.4, 11.2), which vector stores as (8, 11). The
-                        ' test y > 96 keeps the divisor away from zero.
+                        ' test y > 96 keeps the divisor away from zero, and a closer enemy holds
+                        ' its fire.
                         y = Math.Sqrt((dx - x) * (dx - x) + (dy - yy) * (dy - yy))
                         speed = 14
                         If y > 4 * 24 Then
                             blaster(sc14).Tag = New vector((dx - x) / y * speed, (dy - yy) / y * speed)
-                            Exit For
+                            blaster(sc14).Visible = True
                         End If
+                        Exit For
                     End If
                 Next sc14
             End If
@@ -330,7 +331,6 @@ Public Class Form1
             For sc14 = 0 To 7
                 If blaster(sc14).Visible = False Then
                     blaster(sc14).Location = New System.Drawing.Size(boss.Location.X + (boss.Size.Width / 2), boss.Location.Y + (boss.Size.Height / 2))
-                    blaster(sc14).Visible = True
                     dx = fighter.Location.X
                     dy = fighter.Location.Y
 
@@ -338,7 +338,10 @@ Public Class Form1
                     yy = boss.Location.Y + (boss.Size.Height / 2)
                     r = Math.Sqrt((dx - x) * (dx - x) + (dy - yy) * (dy - yy))
                     speed = 14
-                    blaster(sc14).Tag = New vector((dx - x) / r * speed, (dy - yy) / r * speed)
+                    If r > 0 Then
+                        blaster(sc14).Tag = New vector((dx - x) / r * speed, (dy - yy) / r * speed)
+                        blaster(sc14).Visible = True
+                    End If
                     Exit For
                 End If
             Next sc14
@@ -588,9 +591,10 @@ Public Class Form1
                 boss_flag = False
             Else
                 If milky = True Then
-                    p1.Image = My.Resources.milkyws
+                    p1.Image = p2.Image
+                Else
+                    p2.Image = My.Resources.milkyws
                 End If
-                p2.Image = My.Resources.milkyws
                 scr = 0
                 milky = True
             End If
@@ -828,7 +832,7 @@ Public Class Form1
                 Else
                     zako(z).Tag += 1
                     If zako(z).Tag > 30 Then
-                        zako(z).Tag = Int(Rnd() * 3) + 1
+                        zako(z).Tag = Int(Rnd() * 4) + 1
                     End If
                 End If
 

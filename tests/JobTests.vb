@@ -122,6 +122,17 @@ Public Class JobTests
             Assert.Equal(New Point(at.X - 52, at.Y - 69), bullet.Location)
             Tick(f)
             Assert.Equal(New Point(at.X - 44, at.Y - 58), bullet.Location)
+
+            ' Closer than 96 px an enemy holds its fire.
+            bullet.Visible = False
+            For i = 1 To 1000
+                enemy.Tag = 5
+                Place(enemy, at.X - 30, at.Y - 40)
+                Tick(f)
+                For q = 0 To 7
+                    Assert.False(Sprite(f, "blaster", q).Visible)
+                Next
+            Next
         End Using
     End Sub
 
@@ -248,6 +259,12 @@ Public Class JobTests
                 Tick(f)
                 Assert.Equal(56, boss.Location.Y)
                 Assert.NotEqual(112, boss.Location.X)
+                ' The boss fires while the fighter sits on its centre.
+                For i = 1 To 1000
+                    Place(boss, 112, 0)
+                    f.fighter.Location = New Point(112 + boss.Width / 2, 4 + boss.Height / 2)
+                    Tick(f)
+                Next
 
                 boss.Tag = 1
                 Place(Sprite(f, "shot", 0), boss.Location.X + 100, boss.Location.Y + 80)

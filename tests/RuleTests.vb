@@ -50,7 +50,7 @@ Public Class RuleTests
             Assert.Equal(New Point(endX, endY), zako(0).Location)
             Assert.Equal(visible, zako(0).Visible)
             If endTag = 9 Then
-                Assert.InRange(CInt(zako(0).Tag), 1, 3)
+                Assert.InRange(CInt(zako(0).Tag), 1, 4)
             ElseIf endTag >= 0 Then
                 Assert.Equal(endTag, CInt(zako(0).Tag))
             End If
