@@ -483,9 +483,9 @@ Public Class Form1
             If enemy_table2 = 2 Then
                 For sc25 = 8 To 15
                     zako(sc25).Image = GetEnemy(enemy_table2)
-                    zako(sc25).Location = New System.Drawing.Size(Int(64 * 6), Int(-64 * sc25))
+                    zako(sc25).Location = New System.Drawing.Size(64 * 6, -64 * sc25)
 
-                    zako(sc25).Tag = Int(0)
+                    zako(sc25).Tag = 0
                     zako(sc25).Visible = True
                 Next sc25
             Else
@@ -512,8 +512,8 @@ Public Class Form1
                             ' Type 2 enters in column X 384, each enemy 64 px above the one
                             ' before, so they reach the circle one after another and follow each
                             ' other round it.
-                            zako(sc23).Location = New System.Drawing.Size(Int(64 * 6), Int(-64 * sc23))
-                            zako(sc23).Tag = Int(0)
+                            zako(sc23).Location = New System.Drawing.Size(64 * 6, -64 * sc23)
+                            zako(sc23).Tag = 0
                             zako(sc23).Visible = True
                         Next sc23
                     Else
@@ -601,8 +601,8 @@ Public Class Form1
         End If
 
         ' p2 sits directly above p1, so together they cover the screen at any scr.
-        p1.Location = New System.Drawing.Size(Int(0), scr)
-        p2.Location = New System.Drawing.Size(Int(0), Int(scr - p2.Size.Height))
+        p1.Location = New System.Drawing.Size(0, scr)
+        p2.Location = New System.Drawing.Size(0, scr - p2.Size.Height)
         ' Str puts a leading space before non-negative numbers.
         ScoreLabel.Text = "score : " & Str(score)
         MissLabel.Text = "miss : " & Str(miss)
@@ -656,7 +656,7 @@ Public Class Form1
         For z = 0 To 7
             zako(z) = New PictureBox
             zako(z).Image = My.Resources.雑魚
-            zako(z).Tag = Int(0)
+            zako(z).Tag = 0
             zako(z).Size = My.Resources.雑魚.Size
             zako(z).Location = New System.Drawing.Size(Int(Rnd() * 420), Int(Rnd() * -400))
             Controls.Add(zako(z))
@@ -664,7 +664,7 @@ Public Class Form1
         For i = 8 To 15
             zako(i) = New PictureBox
             zako(i).Image = My.Resources.サインカーブ
-            zako(i).Tag = Int(0)
+            zako(i).Tag = 0
             zako(i).Size = My.Resources.サインカーブ.Size
             zako(i).Location = New System.Drawing.Size(Int(Rnd() * 420), Int(Rnd() * -400) - 200)
             Controls.Add(zako(i))
@@ -797,7 +797,7 @@ Public Class Form1
                     If zako(z).Location.Y + 15 < 0 Then
                         zako(z).Location = New System.Drawing.Size(zako(z).Location.X, zako(z).Location.Y + 12)
                     Else
-                        zako(z).Tag = Int(1)
+                        zako(z).Tag = 1
                     End If
                 ElseIf zako(z).Tag > 0 And zako(z).Tag < 5 Then
                     If zako(z).Tag = 1 Then
@@ -842,7 +842,7 @@ Public Class Form1
                     If zako(z).Location.Y + 15 < fighter.Location.Y Then
                         zako(z).Location = New System.Drawing.Size(zako(z).Location.X, zako(z).Location.Y + 15)
                     Else
-                        zako(z).Tag = Int(1)
+                        zako(z).Tag = 1
                     End If
                 ElseIf zako(z).Tag = 2 Then
                     If zako(z).Location.Y + 15 < 512 Then
@@ -860,7 +860,7 @@ Public Class Form1
                         If zako(z).Location.X > fighter.Location.X Then sw = -12
                         zako(z).Location = New System.Drawing.Size(zako(z).Location.X + sw, zako(z).Location.Y - 15)
                     Else
-                        zako(z).Tag = Int(2)
+                        zako(z).Tag = 2
                     End If
                 End If
             ElseIf enemy_table = 2 Then
@@ -869,7 +869,7 @@ Public Class Form1
                     If zako(z).Location.Y + 15 < 256 Then
                         zako(z).Location = New System.Drawing.Size(zako(z).Location.X, zako(z).Location.Y + 15)
                     Else
-                        zako(z).Tag = Int(1)
+                        zako(z).Tag = 1
                     End If
                 ElseIf zako(z).Tag > 75 Then
                     If zako(z).Location.Y + 15 < 512 Then
@@ -887,7 +887,7 @@ Public Class Form1
                     ' circling shows no jump.
                     zako(z).Location = New Size(208 + radius * Math.Cos(zako(z).Tag / 12), 256 + radius * Math.Sin(zako(z).Tag / 12))
 
-                    zako(z).Tag += Int(1)
+                    zako(z).Tag += 1
                 End If
             ElseIf enemy_table = 1 Then
                 If zako(z).Location.Y + 11 < 512 Then
