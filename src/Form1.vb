@@ -885,7 +885,7 @@ Public Class Form1
                     ' full turn (2π ≈ 6.28), and the enemy then dives. At Tag 1 the point is about
                     ' (383, 271), next to the spawn column X 384, so the switch from descent to
                     ' circling shows no jump.
-                    zako(z).Location = New Size(208 + radius * Math.Cos(zako(z).Tag / 12), 256 + radius * Math.Sin(zako(z).Tag / 12))
+                    zako(z).Location = New Size(center.Width + radius * Math.Cos(zako(z).Tag / 12), center.Height + radius * Math.Sin(zako(z).Tag / 12))
 
                     zako(z).Tag += 1
                 End If
