@@ -30,7 +30,7 @@ Public Class Form1
 
     Dim boss_flag As Boolean = False
     Dim zcount As Integer = 0
-    Dim zflag_max = 13
+    Dim zcount_max = 13
 
     Dim milky As Boolean = False
     Dim bmp As New Bitmap(480, 544)
@@ -88,8 +88,8 @@ Public Class Form1
     Public Sub GameTime()
         Dim r1 As Rectangle
         Dim r2 As Rectangle
-        Dim h_key As Boolean
-        Dim h_key2 As Boolean
+        Dim cleared As Boolean
+        Dim cleared2 As Boolean
         Dim sc As Integer
         Dim sc2 As Integer
         Dim sc3 As Integer
@@ -105,9 +105,8 @@ Public Class Form1
         Dim sc13 As Integer
         Dim zako_shoot As Boolean
         Dim sc14 As Integer
-        Dim y As Double
         Dim x As Integer
-        Dim yy As Integer
+        Dim y As Integer
         Dim dx As Integer
         Dim dy As Integer
         Dim r As Double
@@ -127,7 +126,7 @@ Public Class Form1
         Dim sc23 As Integer
         Dim sc24 As Integer
         Dim sc25 As Integer
-        Dim eat_shoot As Integer
+        Dim miss_before As Integer
 
 
         scr += 8
@@ -274,16 +273,16 @@ Public Class Form1
                         dy = fighter.Location.Y
 
                         x = zako(sc13).Location.X
-                        yy = zako(sc13).Location.Y
+                        y = zako(sc13).Location.Y
                         ' Velocity is the direction to the fighter scaled to 14 px per tick.
                         ' Example: with the fighter 60 px right and 80 px below, the distance is
                         ' 100 and the velocity (8.4, 11.2), which vector stores as (8, 11). The
-                        ' test y > 96 keeps the divisor away from zero, and a closer enemy holds
+                        ' test r > 96 keeps the divisor away from zero, and a closer enemy holds
                         ' its fire.
-                        y = Math.Sqrt((dx - x) * (dx - x) + (dy - yy) * (dy - yy))
+                        r = Math.Sqrt((dx - x) * (dx - x) + (dy - y) * (dy - y))
                         speed = 14
-                        If y > 4 * 24 Then
-                            blaster(sc14).Tag = New vector((dx - x) / y * speed, (dy - yy) / y * speed)
+                        If r > 4 * 24 Then
+                            blaster(sc14).Tag = New vector((dx - x) / r * speed, (dy - y) / r * speed)
                             blaster(sc14).Visible = True
                         End If
                         Exit For
@@ -335,11 +334,11 @@ Public Class Form1
                     dy = fighter.Location.Y
 
                     x = boss.Location.X + (boss.Size.Width / 2)
-                    yy = boss.Location.Y + (boss.Size.Height / 2)
-                    r = Math.Sqrt((dx - x) * (dx - x) + (dy - yy) * (dy - yy))
+                    y = boss.Location.Y + (boss.Size.Height / 2)
+                    r = Math.Sqrt((dx - x) * (dx - x) + (dy - y) * (dy - y))
                     speed = 14
                     If r > 0 Then
-                        blaster(sc14).Tag = New vector((dx - x) / r * speed, (dy - yy) / r * speed)
+                        blaster(sc14).Tag = New vector((dx - x) / r * speed, (dy - y) / r * speed)
                         blaster(sc14).Visible = True
                     End If
                     Exit For
@@ -409,7 +408,7 @@ Public Class Form1
             End If
         Next sc15
         ' miss is snapshot here so a hit this tick can be detected after all the collision checks.
-        eat_shoot = miss
+        miss_before = miss
         ' The fighter's hitbox is the central 16 × 16 of its 32 × 32 sprite.
         r1 = New Rectangle(fighter.Location.X + 8, fighter.Location.Y + 8, 16, 16)
         For sc19 = 0 To 15
@@ -454,7 +453,7 @@ Public Class Form1
         End If
         ' This runs before power is cleared below. The hit that ends power therefore keeps
         ' shootlevel, and only a hit while unpowered drops it back to 1.
-        If miss > eat_shoot Then
+        If miss > miss_before Then
             If power = False Then shootlevel = 1
 
 
@@ -462,23 +461,23 @@ Public Class Form1
         If miss > power_miss Then
             power = False
         End If
-        h_key = True
-        h_key2 = True
+        cleared = True
+        cleared2 = True
         For sc21 = 0 To 7
             If zako(sc21).Visible = True Then
-                h_key = False
+                cleared = False
             End If
         Next sc21
         For sc22 = 8 To 15
             If zako(sc22).Visible = True Then
-                h_key2 = False
+                cleared2 = False
             End If
         Next sc22
 
 
         ' The second group (8-15) respawns only after the power-up, with shootlevel above 1 and no
         ' boss. Its waves do not count toward zcount.
-        If h_key2 = True And zako_double = True And shootlevel > 1 And boss_flag = False Then
+        If cleared2 = True And zako_double = True And shootlevel > 1 And boss_flag = False Then
             enemy_table2 = Int(Rnd() * 5)
             If enemy_table2 = 2 Then
                 For sc25 = 8 To 15
@@ -501,10 +500,10 @@ Public Class Form1
         ' Each time the first group is fully cleared, zcount goes up by one. Waves spawn while it
         ' is below 13, and the boss comes at 13. The first boss follows 12 respawned waves. After
         ' a kill zcount restarts at -1, so 13 waves precede the next boss.
-        If h_key = True Then
+        If cleared = True Then
             If boss_flag = False Then
                 zcount = zcount + 1
-                If zcount < zflag_max Then
+                If zcount < zcount_max Then
                     enemy_table = Int(Rnd() * 5)
                     If enemy_table = 2 Then
                         For sc23 = 0 To 7
@@ -526,7 +525,7 @@ Public Class Form1
                     End If
                 End If
             End If
-            If zcount >= zflag_max And boss_flag = False Then
+            If zcount >= zcount_max And boss_flag = False Then
                 boss_flag = True
                 boss.Visible = True
                 boss.Location = New System.Drawing.Size(112, -500)
@@ -540,13 +539,13 @@ Public Class Form1
             End If
         End If
         If boss_flag = False Then
-            h_key = True
+            cleared = True
             For hh = 0 To 7
                 If small(hh).Visible = True Then
-                    h_key = False
+                    cleared = False
                 End If
             Next hh
-            If h_key = True Then
+            If cleared = True Then
                 For h = 0 To 7
                     ' Positions snap to the 32-px grid: X from 0 to 352, Y from -384 to 0. Adding
                     ' scr Mod 32 (0, 8, 16 or 24) lines the objects up with the scrolling tiles. A
@@ -556,13 +555,13 @@ Public Class Form1
                 Next h
 
             End If
-            h_key = True
+            cleared = True
             For hh = 0 To 1
                 If big(hh).Visible = True Then
-                    h_key = False
+                    cleared = False
                 End If
             Next hh
-            If h_key = True Then
+            If cleared = True Then
                 For h = 0 To 1
                     big(h).Location = New System.Drawing.Size(Int(Rnd() * 12) * 32, Int(Rnd() * -12) * 32 + (scr Mod 32))
                     big(h).Visible = True
